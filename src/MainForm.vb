@@ -7,10 +7,10 @@ Public Class MainForm
     Public Const WM_COPYDATA As Int32 = &H4A
     Public Const SC_CLOSE As Int32 = &HF060
     Public Const GW_HWNDNEXT As Int64 = 2
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
     Private Declare Function GetNextWindow Lib "user32" Alias "GetWindow" (ByVal hWnd As IntPtr, ByVal wFlag As Int32) As IntPtr
     Private Declare Function GetWindowTextA Lib "user32" (ByVal hWnd As IntPtr, ByVal lpWindowName As String, ByVal nCount As Int32) As Int32
-    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As IntPtr, ByVal wParam As Int32, ByVal lParam As Int32) As Int32
+    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As IntPtr, ByVal wParam As Int32, ByVal lParam As IntPtr) As Int32
 
     ''' <summary>
     ''' This must match the layout of the Win32 COPYDATASTRUCT, so the field order and types must
@@ -95,11 +95,11 @@ Public Class MainForm
         Loop Until nCount > 1000
     End Sub
 
-    Function VarPtr(ByRef e As Object) As Int32
+    Function VarPtr(ByRef e As Object) As IntPtr
         Dim gch As GCHandle = New GCHandle()
         ' Returns the object's address while pinned; the handle is freed before returning.
         gch = GCHandle.Alloc(e, GCHandleType.Pinned)
-        Dim pObj As Int32 = gch.AddrOfPinnedObject.ToInt32()
+        Dim pObj As IntPtr = gch.AddrOfPinnedObject
         gch.Free()
         Return pObj
     End Function
