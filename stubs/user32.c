@@ -12,12 +12,18 @@
 
 static Display *dpy;
 
+/* The connection to $DISPLAY, opened at the first call; NULL where there is none. */
+static Display *display(void)
+{
+    return dpy ? dpy : (dpy = XOpenDisplay(NULL));
+}
+
 /* The top-level windows, bottom first as XQueryTree gives them; XFree the result. */
 static Window *children(unsigned *n)
 {
     Window root, parent, *w = NULL;
     *n = 0;
-    if (dpy || (dpy = XOpenDisplay(NULL)))
+    if (display())
         XQueryTree(dpy, DefaultRootWindow(dpy), &root, &parent, &w, n);
     return w;
 }
@@ -60,8 +66,10 @@ int GetWindowTextA(Window hwnd, char *text, int size)
 {
     char *name = NULL;
     int length = 0;
-    if (size > 0 && (dpy || (dpy = XOpenDisplay(NULL))) && XFetchName(dpy, hwnd, &name) && name) {
-        length = strlen(name) < (size_t)size ? strlen(name) : size - 1;
+    if (size > 0 && display() && XFetchName(dpy, hwnd, &name) && name) {
+        length = strlen(name);
+        if (length > size - 1)
+            length = size - 1;
         memcpy(text, name, length);
         XFree(name);
     }
