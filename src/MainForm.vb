@@ -95,12 +95,10 @@ Public Class MainForm
         Loop Until nCount > 1000
     End Sub
 
-    Function VarPtr(ByRef e As Object) As IntPtr
-        Dim gch As GCHandle = New GCHandle()
-        ' Returns the object's address while pinned; the handle is freed before returning.
+    Function VarPtr(ByRef e As Object, ByRef gch As GCHandle) As IntPtr
+        ' Returns the object's address, pinned until the caller frees gch.
         gch = GCHandle.Alloc(e, GCHandleType.Pinned)
         Dim pObj As IntPtr = gch.AddrOfPinnedObject
-        gch.Free()
         Return pObj
     End Function
 
@@ -113,14 +111,17 @@ Public Class MainForm
             strTitle = "DXSpotter: " & strTitle & " cluster"
             Dim hwnd As IntPtr = FindWindow("#32770", strTitle)
             If (Not hwnd.Equals(IntPtr.Zero)) Then
+                Dim gchMessage, gchData As GCHandle
                 Dim cdata As CopyData = New CopyData()
-                cdata.lpData = CType(VarPtr(strMessage), IntPtr)
+                cdata.lpData = CType(VarPtr(strMessage, gchMessage), IntPtr)
                 ' dwData carries this form's window handle.
                 cdata.dwData = CType(Me.Handle.ToInt32(), IntPtr)
                 ' The byte count is two per character. For "Disconnect", that is 10 characters and
                 ' 20 bytes.
                 cdata.cbData = strMessage.Length * 2
-                SendMessage(hwnd, CType(WM_COPYDATA, IntPtr), 0, VarPtr(cdata))
+                SendMessage(hwnd, CType(WM_COPYDATA, IntPtr), 0, VarPtr(cdata, gchData))
+                gchData.Free()
+                gchMessage.Free()
             End If
         Else
             MessageBox.Show("DXSpotter is not running.")
