@@ -10,7 +10,7 @@ Public Class MainForm
     Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
     Private Declare Function GetNextWindow Lib "user32" Alias "GetWindow" (ByVal hWnd As IntPtr, ByVal wFlag As Int32) As IntPtr
     Private Declare Function GetWindowTextA Lib "user32" (ByVal hWnd As IntPtr, ByVal lpWindowName As String, ByVal nCount As Int32) As Int32
-    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As IntPtr, ByVal wParam As Int32, ByVal lParam As IntPtr) As Int32
+    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As IntPtr) As Int32
 
     ''' <summary>
     ''' This must match the layout of the Win32 COPYDATASTRUCT, so the field order and types must
@@ -119,7 +119,7 @@ Public Class MainForm
                 ' The byte count is two per character. For "Disconnect", that is 10 characters and
                 ' 20 bytes.
                 cdata.cbData = strMessage.Length * 2
-                SendMessage(hwnd, CType(WM_COPYDATA, IntPtr), 0, VarPtr(cdata, gchData))
+                SendMessage(hwnd, WM_COPYDATA, 0, VarPtr(cdata, gchData))
                 gchData.Free()
                 gchMessage.Free()
             End If
@@ -147,7 +147,7 @@ Public Class MainForm
             If m_nResult = 0 Then
                 Dim hwnd As IntPtr = FindWindow("#32770", strTitle)
                 If (Not hwnd.Equals(IntPtr.Zero)) Then
-                    SendMessage(hwnd, CType(WM_SYSCOMMAND, IntPtr), SC_CLOSE, 0)
+                    SendMessage(hwnd, WM_SYSCOMMAND, SC_CLOSE, 0)
                 End If
             Else
                 MessageBox.Show("DXSpotter is still connected. Please disconnect it from the cluster first.")

@@ -101,7 +101,7 @@ static intptr_t deliver(const Record *r, char *data)
 
 /* Sends msg to the program that owns hwnd and waits for its result, meanwhile delivering the
    messages that it sends back to this process's windows. */
-int SendMessageA(Window hwnd, intptr_t msg, int wParam, const COPYDATASTRUCT *lParam)
+int SendMessageA(Window hwnd, unsigned msg, int wParam, const COPYDATASTRUCT *lParam)
 {
     struct sockaddr_un a;
     Record r = { hwnd, msg, wParam, 0, 0 };
