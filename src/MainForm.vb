@@ -6,7 +6,7 @@ Public Class MainForm
     Public Const WM_SYSCOMMAND As Int32 = &H112
     Public Const WM_COPYDATA As Int32 = &H4A
     Public Const SC_CLOSE As Int32 = &HF060
-    Public Const GW_HWNDNEXT As Int64 = 2
+    Public Const GW_HWNDNEXT As Int32 = 2
     Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
     Private Declare Function GetNextWindow Lib "user32" Alias "GetWindow" (ByVal hWnd As IntPtr, ByVal wFlag As Int32) As IntPtr
     Private Declare Function GetWindowTextA Lib "user32" (ByVal hWnd As IntPtr, ByVal lpWindowName As String, ByVal nCount As Int32) As Int32
@@ -38,22 +38,18 @@ Public Class MainForm
         Dim cdata As CopyData
         Select Case m.Msg
             Case WM_COPYDATA
-                cdata = New CopyData()
                 cdata = CType(Marshal.PtrToStructure(m.LParam, GetType(CopyData)), CopyData)
                 ' The reply's dwData is the result. OnButtonClose reads m_nResult right after
                 ' sending, so it sees a new value only if the reply arrived before SendMessage
                 ' returned. Otherwise it still holds the last reply's value, or -1 if none has
                 ' come.
                 m_nResult = cdata.dwData
-                Dim nLength As Int32 = cdata.cbData
-                If (nLength > 0) Then
+                If (cdata.cbData > 0) Then
                     ' The text is read up to the first null and then cut to cbData characters.
                     ' Substring throws ArgumentOutOfRangeException if that text is shorter than
                     ' cbData.
-                    Dim sMessage As String = Marshal.PtrToStringAnsi(cdata.lpData).Substring(0, cdata.cbData)
-                    richTextBoxInfo.Text = sMessage
+                    richTextBoxInfo.Text = Marshal.PtrToStringAnsi(cdata.lpData).Substring(0, cdata.cbData)
                 End If
-                Exit Select
         End Select
         MyBase.WndProc(m)
     End Sub
@@ -73,15 +69,14 @@ Public Class MainForm
         Do
             sTitle = New String(" "c, 260)
             nWnd = GetNextWindow(nWnd, GW_HWNDNEXT)
-            If (nWnd.ToInt32() <> 0) Then
+            If (nWnd <> IntPtr.Zero) Then
                 GetWindowTextA(nWnd, sTitle, 260)
                 ' The title is expected as "DXSpotter: <name> cluster". For "DXSpotter: ABC
                 ' cluster", the text after the colon is " ABC cluster". Trim's result is not
                 ' assigned, so the leading space stays. Split then gives "", "ABC" and "cluster",
                 ' and the name is element 1.
                 If (sTitle.Length > 0) AndAlso (sTitle.Contains("DXSpotter:") And sTitle.Contains("cluster")) Then
-                    Dim tmp As String = sTitle
-                    tmp = tmp.Substring(tmp.IndexOf(CChar(":")) + 1)
+                    Dim tmp As String = sTitle.Substring(sTitle.IndexOf(":"c) + 1)
                     tmp.Trim()
                     dxsName = tmp.Split(New Char() {" "c})
                     listBoxDXS.Items.Add(dxsName(1))
@@ -98,8 +93,7 @@ Public Class MainForm
     Function VarPtr(ByRef e As Object, ByRef gch As GCHandle) As IntPtr
         ' Returns the object's address, pinned until the caller frees gch.
         gch = GCHandle.Alloc(e, GCHandleType.Pinned)
-        Dim pObj As IntPtr = gch.AddrOfPinnedObject
-        Return pObj
+        Return gch.AddrOfPinnedObject
     End Function
 
     Protected Sub SendMessageToSpotter(ByVal strMessage As String)
@@ -113,9 +107,9 @@ Public Class MainForm
             If (Not hwnd.Equals(IntPtr.Zero)) Then
                 Dim gchMessage, gchData As GCHandle
                 Dim cdata As CopyData = New CopyData()
-                cdata.lpData = CType(VarPtr(strMessage, gchMessage), IntPtr)
+                cdata.lpData = VarPtr(strMessage, gchMessage)
                 ' dwData carries this form's window handle.
-                cdata.dwData = CType(Me.Handle.ToInt32(), IntPtr)
+                cdata.dwData = Me.Handle
                 ' The byte count is two per character. For "Disconnect", that is 10 characters and
                 ' 20 bytes.
                 cdata.cbData = strMessage.Length * 2
@@ -160,8 +154,6 @@ Public Class MainForm
     Private Sub OnButtonConnect(ByVal sender As Object, ByVal e As EventArgs) Handles buttonConnect.Click
         Dim nIndex As Int32 = listBoxDXS.SelectedIndex
         If nIndex <> -1 Then
-            Dim strTitle As String = listBoxDXS.Text
-            strTitle = "DXSpotter: " & strTitle & " cluster"
             Dim strCluster As String = textBoxCluster.Text
             If strCluster.Length > 0 Then
                 SendMessageToSpotter("Connect:" & strCluster)
