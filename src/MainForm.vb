@@ -64,7 +64,7 @@ Public Class MainForm
         ' next sibling before testing, so this first window is never checked.
         nWnd = FindWindow(vbNullString, vbNullString)
         Dim nCount As Int32 = 0
-        Dim dxsName As String() = Nothing
+        Dim sWords As String() = Nothing
         ' The scan stops after 1001 steps whether or not the window list has ended.
         Do
             sTitle = New String(" "c, 260)
@@ -76,10 +76,10 @@ Public Class MainForm
                 ' assigned, so the leading space stays. Split then gives "", "ABC" and "cluster",
                 ' and the name is element 1.
                 If (sTitle.Length > 0) AndAlso (sTitle.Contains("DXSpotter:") And sTitle.Contains("cluster")) Then
-                    Dim tmp As String = sTitle.Substring(sTitle.IndexOf(":"c) + 1)
-                    tmp.Trim()
-                    dxsName = tmp.Split(New Char() {" "c})
-                    listBoxDXS.Items.Add(dxsName(1))
+                    Dim sAfterColon As String = sTitle.Substring(sTitle.IndexOf(":"c) + 1)
+                    sAfterColon.Trim()
+                    sWords = sAfterColon.Split(New Char() {" "c})
+                    listBoxDXS.Items.Add(sWords(1))
                     If (listBoxDXS.Items.Count > 0) Then
                         ' The selection returns to the first item after every add.
                         listBoxDXS.SelectedIndex = 0
